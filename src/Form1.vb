@@ -336,7 +336,7 @@ Public Class Form1
 
     Private Sub Failed(ByVal e As System.Exception) Implements IClient.Failed
         MessageBox.Show("Error:" & e.Message, "Descarga de Mapas", MessageBoxButtons.OK, MessageBoxIcon.Information)
-        TaskCompleted(True)
+        Completed(True)
         PBMapa2.Image = bmkike
     End Sub
 

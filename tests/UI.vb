@@ -1,0 +1,74 @@
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Un solo hilo de interfaz para todas las pruebas (Mono admite uno). Ejecuta corre cada prueba
+''' en él; Responde contesta desde un temporizador a la ventana modal que abra la prueba.
+''' </summary>
+Public Module UI
+    Private hilo As Control
+
+    Public Sub Ejecuta(ByVal accion As Action)
+        If hilo Is Nothing Then
+            Dim listo As New ManualResetEvent(False)
+            Dim t As New Thread(Sub()
+                                    hilo = New Control()
+                                    hilo.CreateControl()
+                                    listo.Set()
+                                    Application.Run()
+                                End Sub)
+            t.IsBackground = True
+            t.SetApartmentState(ApartmentState.STA)
+            t.Start()
+            listo.WaitOne()
+        End If
+        Dim fallo As Exception = Nothing
+        hilo.Invoke(New MethodInvoker(Sub()
+                                          Try
+                                              accion()
+                                          Catch ex As Exception
+                                              fallo = ex
+                                          End Try
+                                      End Sub))
+        If fallo IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(fallo).Throw()
+    End Sub
+
+    ''' <summary>
+    ''' Cuando se abra una ventana cuyo tipo se llame nombreTipo, llama a respuesta con ella.
+    ''' </summary>
+    Public Sub Responde(ByVal nombreTipo As String, ByVal respuesta As Action(Of Form))
+        Dim t As New System.Windows.Forms.Timer()
+        t.Interval = 100
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms
+                                   If f.GetType().Name = nombreTipo AndAlso f.Visible Then
+                                       t.Stop()
+                                       respuesta(f)
+                                       Exit For
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Cierra el próximo MessageBox y devuelve su texto a través de la lista.
+    ''' </summary>
+    Public Function CierraMensajes() As List(Of String)
+        Dim textos As New List(Of String)
+        Responde("MessageBoxForm", Sub(f)
+                                        textos.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                        f.Close()
+                                    End Sub)
+        Return textos
+    End Function
+
+    Public Function AbreForm1() As Sigpac01.Form1
+        Dim f As New Sigpac01.Form1()
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+End Module
