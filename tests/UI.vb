@@ -65,6 +65,36 @@ Public Module UI
         Return textos
     End Function
 
+    Private puerto As Integer
+
+    ''' <summary>
+    ''' Arranca una vez el servidor de teselas sustituto en un puerto libre y apunta a él el proxy.
+    ''' </summary>
+    Public Sub UsaServidor()
+        If puerto = 0 Then
+            Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            l.Start()
+            puerto = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+            l.Stop()
+            Dim t As New Thread(Sub() TileServer.TileServer.Main({CStr(puerto)}))
+            t.IsBackground = True
+            t.Start()
+            Thread.Sleep(500)
+        End If
+        Sigpac01.MiProxy_Conf.tipo = Sigpac01.TIPOPROXY.CUSTOM
+        Sigpac01.MiProxy_Conf.httpproxy = "127.0.0.1"
+        Sigpac01.MiProxy_Conf.puerto = puerto
+    End Sub
+
+    Public Sub Espera(ByVal condicion As Func(Of Boolean))
+        Dim fin As Date = Now.AddSeconds(60)
+        Do Until condicion() OrElse Now > fin
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+        Assert.True(condicion())
+    End Sub
+
     Public Function AbreForm1() As Sigpac01.Form1
         Dim f As New Sigpac01.Form1()
         f.Show()

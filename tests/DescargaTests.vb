@@ -1,0 +1,91 @@
+Imports System.Drawing
+Imports System.IO
+Imports Sigpac01
+
+Public Class DescargaTests
+
+    Private Shared Function Carpeta() As String
+        Dim d As String = Path.Combine(Path.GetTempPath(), "sigpac01-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(d)
+        Environment.CurrentDirectory = d
+        Return d
+    End Function
+
+    <Fact>
+    Public Sub Traer_GuardaCadaMapaConSuCalibracion_YVaciaLaLista()
+        UI.Ejecuta(Sub()
+                       Dim d As String = Carpeta()
+                       Using f As Form1 = UI.AbreForm1()
+                           UI.UsaServidor()
+                           Dim mensajes = UI.CierraMensajes()
+                           f.BTraer.PerformClick()
+                           Assert.Equal("Antes debe añadir mapas con el botón  + ", mensajes.Single())
+
+                           f.BAddMapBatch.PerformClick()
+                           f.TBCx.Text = "425000"
+                           f.TBDimY.Text = "2"
+                           f.BAddMapBatch.PerformClick()
+                           Assert.Equal("Mapas a traer: 2", f.LabelList.Text)
+                           f.BTraer.PerformClick()
+                           UI.Espera(Function() f.LBMapas.Items.Count = 0 AndAlso f.BTraer.Enabled)
+
+                           Assert.Equal("Mapas a traer: 0", f.LabelList.Text)
+                           Using bm As New Bitmap(Path.Combine(d, "c:\30_423000_4474000_T25.jpg"))
+                               Assert.Equal(New Size(250, 250), bm.Size)
+                           End Using
+                           Using bm As New Bitmap(Path.Combine(d, "c:\30_425000_4474000_T25.jpg"))
+                               Assert.Equal(New Size(250, 500), bm.Size)
+                           End Using
+                           Dim mapa As String() = File.ReadAllLines(Path.Combine(d, "c:\30_425000_4474000_T25.map"))
+                           Dim se As New Coordenadas()
+                           se.Huso = 30
+                           se.UTMX = 426000
+                           se.UTMY = 4472000
+                           se.ToGeo()
+                           Dim en = Globalization.CultureInfo.InvariantCulture
+                           Assert.Equal("30_425000_4474000_T25.jpg", mapa(1))
+                           Assert.Contains("European 1950", mapa(4))
+                           Assert.Contains("Point03,xy,249,499,in, deg,,,N,,,E, grid,30,426000,4472000,N", mapa)
+                           Assert.Contains("MMPLL,3," & se.lon.ToString(en) & "," & se.lat.ToString(en), mapa)
+                           Assert.Contains("MM1B,4", mapa)
+                       End Using
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Abortar_DevuelveLaLista_YCerrarSeNiegaDuranteLaDescarga()
+        UI.Ejecuta(Sub()
+                       Carpeta()
+                       Using f As Form1 = UI.AbreForm1()
+                           UI.UsaServidor()
+                           f.TBDimX.Text = "5"
+                           f.TBDimY.Text = "5"
+                           f.BAddMapBatch.PerformClick()
+                           f.BTraer.PerformClick()
+                           Dim mensajes = UI.CierraMensajes()
+                           f.Close()
+                           Assert.Equal("Antes de salir debe pararse antes la descarga de mapas", mensajes.Single())
+                           Assert.False(f.IsDisposed)
+
+                           f.BStop.PerformClick()
+                           UI.Espera(Function() f.BTraer.Enabled)
+                           Assert.Equal(1, f.LBMapas.Items.Count)
+                           Assert.True(f.LBMapas.Enabled)
+                           Assert.False(File.Exists("c:\30_423000_4474000_T25.jpg"))
+                       End Using
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TraeMapaBasicoSinLogo_DevuelveLaImagenDelServidor()
+        UI.Ejecuta(Sub()
+                       UI.UsaServidor()
+                       Dim m As New MapaSig(TIPOS.MTN_25, 423000, 4474000, 30, 1000, 1000, 4, True)
+                       Dim una As Bitmap = m.TraeMapaBasico(TIPOS.MTN_25, 423000, 4474000, 30)
+                       Dim dos As Bitmap = m.TraeMapaBasico_SinLogo(TIPOS.MTN_25, 423000, 4474000, 30, 1)
+                       Assert.Equal(New Size(256, 256), dos.Size)
+                       Assert.Equal(una.GetPixel(100, 200), dos.GetPixel(100, 200))
+                   End Sub)
+    End Sub
+
+End Class
