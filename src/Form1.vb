@@ -319,6 +319,7 @@ Public Class Form1
 
     Private Sub MenuDeleteList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuDeleteList.Click
         LBMapas.Items.Clear()
+        LabelList.Text = "Mapas a traer: " & CStr(Me.LBMapas.Items.Count)
     End Sub
 
 #Region "IClient"
