@@ -9,9 +9,12 @@ Imports System.Threading
 ''' </summary>
 Public Module UI
     Private hilo As Control
+    Private falloDialogo As Exception
 
     Public Sub Ejecuta(ByVal accion As Action)
         If hilo Is Nothing Then
+            ' El registro de Mono (HKLM) de las pruebas va a una carpeta temporal, no al de la máquina.
+            Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", IO.Path.Combine(IO.Path.GetTempPath(), "sigpac01-registro-" & Guid.NewGuid().ToString("N")))
             Dim listo As New ManualResetEvent(False)
             Dim t As New Thread(Sub()
                                     hilo = New Control()
@@ -32,6 +35,8 @@ Public Module UI
                                               fallo = ex
                                           End Try
                                       End Sub))
+        If falloDialogo IsNot Nothing Then fallo = falloDialogo
+        falloDialogo = Nothing
         If fallo IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(fallo).Throw()
     End Sub
 
@@ -45,7 +50,12 @@ Public Module UI
                                For Each f As Form In Application.OpenForms
                                    If f.GetType().Name = nombreTipo AndAlso f.Visible Then
                                        t.Stop()
-                                       respuesta(f)
+                                       Try
+                                           respuesta(f)
+                                       Catch ex As Exception
+                                           falloDialogo = ex
+                                           f.Close()
+                                       End Try
                                        Exit For
                                    End If
                                Next
