@@ -58,6 +58,7 @@ Partial Public Class Form1
     Friend WithEvents BStop As System.Windows.Forms.Button
     Friend WithEvents LabelList As System.Windows.Forms.Label
     Friend WithEvents MenuProxy As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuTrack As System.Windows.Forms.MenuItem
     Friend WithEvents cb33 As System.Windows.Forms.CheckBox
     Friend WithEvents cb22 As System.Windows.Forms.CheckBox
     Friend WithEvents Label11 As System.Windows.Forms.Label
@@ -124,6 +125,7 @@ Partial Public Class Form1
         Me.MenuItem1 = New System.Windows.Forms.MenuItem()
         Me.MenuCuadricula = New System.Windows.Forms.MenuItem()
         Me.MenuProxy = New System.Windows.Forms.MenuItem()
+        Me.MenuTrack = New System.Windows.Forms.MenuItem()
         Me.tbnombremapa = New System.Windows.Forms.TextBox()
         Me.Label9 = New System.Windows.Forms.Label()
         Me.Label10 = New System.Windows.Forms.Label()
@@ -559,7 +561,7 @@ Partial Public Class Form1
         'MenuItem1
         '
         Me.MenuItem1.Index = 1
-        Me.MenuItem1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuCuadricula, Me.MenuProxy})
+        Me.MenuItem1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuCuadricula, Me.MenuProxy, Me.MenuTrack})
         Me.MenuItem1.Text = "Avanzado"
         '
         'MenuCuadricula
@@ -571,6 +573,11 @@ Partial Public Class Form1
         '
         Me.MenuProxy.Index = 1
         Me.MenuProxy.Text = "Configuración"
+        '
+        'MenuTrack
+        '
+        Me.MenuTrack.Index = 2
+        Me.MenuTrack.Text = "Mapas de un Track"
         '
         'tbnombremapa
         '

@@ -415,6 +415,17 @@ Public Class Form1
     End Sub
 
 
+    Private Sub MenuTrack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuTrack.Click
+        Dim ofd As New OpenFileDialog
+        ofd.Title = "Elegir Track de OziExplorer"
+        ofd.Filter = "Tracks de OziExplorer(*.plt)|*.plt"
+        If ofd.ShowDialog() = DialogResult.OK AndAlso Not LeeOziTrack(ofd.FileName) Then
+            MessageBox.Show("El fichero no es un track de OziExplorer válido", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
+        ofd.Dispose()
+    End Sub
+
+
     ''' <summary>
     ''' Unchecking the others raises this event again for each of them; the early exit on
     ''' unchecked senders stops that from changing origen. If the checked box itself is clicked
@@ -730,19 +741,17 @@ Public Class Form1
             xx2 = (coords(i).UTMX - minCx) / dx
             yy2 = (coords(i).UTMY - minCy) / dy
 
+            ' The ends are ordered west to east, each keeping its own y, so a segment that runs
+            ' south-east keeps its direction.
             If xx1 < xx2 Then
                 x1 = xx1
-                x2 = xx2
-            Else
-                x1 = xx2
-                x2 = xx1
-            End If
-
-            If yy1 < yy2 Then
                 y1 = yy1
+                x2 = xx2
                 y2 = yy2
             Else
+                x1 = xx2
                 y1 = yy2
+                x2 = xx1
                 y2 = yy1
             End If
 
@@ -761,10 +770,12 @@ Public Class Form1
             Next
 
             ' This does the same for horizontal boundaries, so a steep segment does not skip
-            ' rows the column pass misses.
-            For j As Integer = (CInt(Math.Floor(y1)) + 1) To CInt(Math.Floor(y2))
+            ' rows the column pass misses. The segment may cross northward or southward, so
+            ' the cells on both sides of the boundary are marked.
+            For j As Integer = (CInt(Math.Floor(Math.Min(y1, y2))) + 1) To CInt(Math.Floor(Math.Max(y1, y2)))
                 x12 = CInt(Math.Floor((x2 - x1) / (y2 - y1) * (j - y1) + x1))
                 result(j, x12) = True
+                result(j - 1, x12) = True
             Next
         Next
 
