@@ -77,6 +77,31 @@ Public Class DescargaTests
     End Sub
 
     <Fact>
+    Public Sub Traer_SinServidor_MuestraElErrorYDevuelveLaLista()
+        UI.Ejecuta(Sub()
+                       Carpeta()
+                       Using f As Form1 = UI.AbreForm1()
+                           Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+                           l.Start()
+                           MiProxy_Conf.tipo = TIPOPROXY.CUSTOM
+                           MiProxy_Conf.httpproxy = "127.0.0.1"
+                           MiProxy_Conf.puerto = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+                           l.Stop()
+                           f.BAddMapBatch.PerformClick()
+                           Dim mensajes = UI.CierraMensajes()
+                           f.BTraer.PerformClick()
+                           Dim fin As Date = Now.AddSeconds(1)
+                           UI.Espera(Function() Now > fin)
+                           f.BStop.PerformClick()
+                           UI.Espera(Function() mensajes.Count = 1 AndAlso f.BTraer.Enabled)
+                           Assert.StartsWith("Error:Error en conexión al servidor", mensajes(0))
+                           Assert.Equal(1, f.LBMapas.Items.Count)
+                           Assert.True(f.LBMapas.Enabled)
+                       End Using
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TraeMapaBasicoSinLogo_DevuelveLaImagenDelServidor()
         UI.Ejecuta(Sub()
                        UI.UsaServidor()
