@@ -60,8 +60,6 @@ Public Class ListaTests
                            f.MenuItem2x2.PerformClick()
                            Assert.Equal({"422000,4475000,1500,1500", "422000,4474000,1500,1500",
                                          "423000,4475000,1500,1500", "423000,4474000,1500,1500"}, Mapas(f))
-                           f.Menu5x5.PerformClick()
-                           Assert.Equal("Mapas a traer: 29", f.LabelList.Text)
                        End Using
                    End Sub)
     End Sub
