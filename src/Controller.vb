@@ -8,6 +8,7 @@ Public Class Controller
     Private mClient As Form
     Private mRunning As Boolean
     Private mPercent As Integer
+    Private mThread As System.Threading.Thread
 
     Public Sub New(ByVal Client As IClient)
         ' The cast to Form1 gives access to BeginInvoke and Invoke, so calls reach the form's UI
@@ -15,7 +16,7 @@ Public Class Controller
         mClient = CType(Client, Global.Sigpac01.Form1)
     End Sub
 
-    Public Sub Start(Optional ByVal MapaSig As IMapaSig = Nothing)
+    Public Sub Start(ByVal MapaSig As IMapaSig)
         ' Only one run at a time. mRunning is set before the thread starts, so a second Start
         ' during a run throws.
         If mRunning Then
@@ -28,8 +29,10 @@ Public Class Controller
         ' when start begins.
         mMapaSig.Initialize(Me)
 
-        Dim t As New System.Threading.Thread(AddressOf mMapaSig.start)
-        t.Start()
+        ' mThread is this run's worker; a worker of an earlier run no longer counts as running and
+        ' its Failed and Completed are dropped, so it cannot end the new run.
+        mThread = New System.Threading.Thread(AddressOf mMapaSig.start)
+        mThread.Start()
         CType(mClient, IClient).Start(Me)
     End Sub
 
@@ -49,6 +52,7 @@ Public Class Controller
 
     Private Delegate Sub FailedDelegate(ByVal e As Exception)
     Private Sub Failed(ByVal e As Exception) Implements IController.Failed
+        If System.Threading.Thread.CurrentThread IsNot mThread Then Return
         ' The flag is cleared before Invoke, so IsRunning is already False inside the form's
         ' handler.
         mRunning = False
@@ -69,6 +73,7 @@ Public Class Controller
 
     Private Delegate Sub CompletedDelegate(ByVal Cancelled As Boolean)
     Private Sub Completed(ByVal Cancelled As Boolean) Implements IController.Completed
+        If System.Threading.Thread.CurrentThread IsNot mThread Then Return
         mRunning = False
         mClient.Invoke(
           New CompletedDelegate(AddressOf CType(mClient, IClient).Completed), _
@@ -83,7 +88,7 @@ Public Class Controller
 
     Private ReadOnly Property Running() As Boolean Implements IController.Running
         Get
-            Return mRunning
+            Return mRunning AndAlso System.Threading.Thread.CurrentThread Is mThread
         End Get
     End Property
 End Class

@@ -46,14 +46,19 @@ Public Class MapaSig
 
     ''' <summary>
     ''' Completed gets False when TraeMapas_1_50000 returns True, and True on failure or
-    ''' cancellation.
+    ''' cancellation. An exception that escapes it, such as a tile that was received but can't
+    ''' be drawn, goes to Failed.
     ''' </summary>
     Public Sub start() Implements Global.Sigpac01.IMapaSig.start
-        If CBool(TraeMapas_1_50000(tipo, posx, posy, zona, dimx, dimy, resolucion, conlogo)) Then
-            mController.Completed(False)
-        Else
-            mController.Completed(True)
-        End If
+        Try
+            If CBool(TraeMapas_1_50000(tipo, posx, posy, zona, dimx, dimy, resolucion, conlogo)) Then
+                mController.Completed(False)
+            Else
+                mController.Completed(True)
+            End If
+        Catch ex As Exception
+            mController.Failed(ex)
+        End Try
     End Sub
 
     Dim merrores As Integer = 0
@@ -169,7 +174,9 @@ Public Class MapaSig
                 ' Cancellation is checked before each download. Display(Nothing, 0) clears the
                 ' progress view.
                 If Me.mController.Running = False Then
+                    custom_gx.Dispose()
                     custom_gx = Nothing
+                    BaseDibujo.Dispose()
                     BaseDibujo = Nothing
                     mController.Display(Nothing, 0)
                     Return (False)
@@ -200,6 +207,7 @@ Public Class MapaSig
 
         Next
 
+        custom_gx.Dispose()
         custom_gx = Nothing
         baseM = Nothing
 
@@ -270,6 +278,7 @@ Public Class MapaSig
             ' The JPEG is saved at quality 50 under the same base name as the .map file, so the
             ' two stay paired.
             SaveBitmap(BaseDibujo, 50, "c:\" + nombrefichero + ".jpg")
+            BaseDibujo.Dispose()
             BaseDibujo = Nothing
             GC.Collect()
             Return (True)
@@ -378,9 +387,12 @@ Public Class MapaSig
                 myWebResp.Close()
                 ' Success ends the loop with the decoded tile as the result.
                 contadorerrores = 0
-            Catch e As WebException
-                If e.Status = WebExceptionStatus.ConnectFailure Then
+            Catch e As Exception
+                ' A body cut short or an image that can't be decoded counts as a failed attempt too.
+                If TryCast(e, WebException)?.Status = WebExceptionStatus.ConnectFailure Then
                 End If
+                ' An HTTP error status carries its own response, which holds a connection until closed.
+                TryCast(e, WebException)?.Response?.Close()
                 System.Threading.Thread.Sleep(20000 * (11 - contadorerrores))
                 TraeTile = Nothing
                 contadorerrores -= 1
@@ -402,8 +414,8 @@ Public Class MapaSig
     End Function
 
     ''' <summary>
-    ''' Uses the same retry rules as TraeTile. QueryFormat receives the map name, posx, posy, the
-    ''' far corner one tile extent away, and zona in its slots.
+    ''' Uses the same retry rules as TraeTile. QueryFormat receives the map name, zona, the source
+    ''' resolution and the column and row of the tile that holds posx, posy, as in TraeMapas_1_50000.
     ''' </summary>
     Function TraeMapaBasico( _
     ByVal tipo As TIPOS, _
@@ -426,7 +438,7 @@ Public Class MapaSig
         TraeMapaBasico = Nothing
 
 
-        sbsalida.AppendFormat(QueryFormat, nombremapas(tipo), posx, posy, (posx + (WP * resorigen(tipo))), (posy - (HP * resorigen(tipo))), zona)
+        sbsalida.AppendFormat(QueryFormat, nombremapas(tipo), zona, (1000 * resorigen(tipo)), Math.Floor(posx / (WP * resorigen(tipo))), Math.Floor(posy / (HP * resorigen(tipo))))
 
 
         Do While contadorerrores > 0
@@ -466,9 +478,12 @@ Public Class MapaSig
                 streamResponse = Nothing
                 myWebResp.Close()
                 contadorerrores = 0
-            Catch e As WebException
-                If e.Status = WebExceptionStatus.ConnectFailure Then
+            Catch e As Exception
+                ' A body cut short or an image that can't be decoded counts as a failed attempt too.
+                If TryCast(e, WebException)?.Status = WebExceptionStatus.ConnectFailure Then
                 End If
+                ' An HTTP error status carries its own response, which holds a connection until closed.
+                TryCast(e, WebException)?.Response?.Close()
                 System.Threading.Thread.Sleep(20000 * (11 - contadorerrores))
                 TraeMapaBasico = Nothing
                 contadorerrores -= 1

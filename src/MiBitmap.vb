@@ -9,8 +9,10 @@ Module MiBitmap
 
         ''' <summary>
         ''' write emits these fields in declaration order. bfType &amp;H4D42 goes out little-endian
-        ''' as the bytes "BM".
+        ''' as the bytes "BM". Sequential layout packed to 2 bytes gives Marshal.SizeOf the 14 bytes
+        ''' that write emits.
         ''' </summary>
+        <StructLayout(LayoutKind.Sequential, Pack:=2)>
         Public Class BITMAPFILEHEADER
             Public bfType As Int16
             Public bfSize As Int32
@@ -41,8 +43,9 @@ Module MiBitmap
 
         ''' <summary>
         ''' The defaults describe an uncompressed 8-bit image with a 256-entry palette, matching
-        ''' BITMAP256GRAYSCALECOLORTABLE.
+        ''' BITMAP256GRAYSCALECOLORTABLE. Sequential layout gives Marshal.SizeOf its 40 bytes.
         ''' </summary>
+        <StructLayout(LayoutKind.Sequential)>
         Public Class BITMAPINFOHEADER
             Public biSize As Int32
             Public biWidth As Int32
@@ -214,6 +217,8 @@ Module MiBitmap
                             ' OverflowException.
                             tmp_byte = CType(bData.GetValue(y), Byte)
                             bw.Write(tmp_byte)
+                            ' Each row ends padded with zeros to a multiple of 4 bytes, as BMP rows are.
+                            If (y + 1) Mod nWide = 0 Then bw.Write(New Byte((4 - nWide Mod 4) Mod 4 - 1) {})
                         Next y
 
                         ' Rewind so the Bitmap below reads from the file header.

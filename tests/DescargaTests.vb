@@ -81,22 +81,80 @@ Public Class DescargaTests
         UI.Ejecuta(Sub()
                        Carpeta()
                        Using f As Form1 = UI.AbreForm1()
-                           Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-                           l.Start()
-                           MiProxy_Conf.tipo = TIPOPROXY.CUSTOM
-                           MiProxy_Conf.httpproxy = "127.0.0.1"
-                           MiProxy_Conf.puerto = CType(l.LocalEndpoint, Net.IPEndPoint).Port
-                           l.Stop()
                            f.BAddMapBatch.PerformClick()
-                           Dim mensajes = UI.CierraMensajes()
-                           f.BTraer.PerformClick()
-                           Dim fin As Date = Now.AddSeconds(1)
-                           UI.Espera(Function() Now > fin)
-                           f.BStop.PerformClick()
-                           UI.Espera(Function() mensajes.Count = 1 AndAlso f.BTraer.Enabled)
-                           Assert.StartsWith("Error:Error en conexión al servidor", mensajes(0))
-                           Assert.Equal(1, f.LBMapas.Items.Count)
-                           Assert.True(f.LBMapas.Enabled)
+                           ' Sin nadie en el puerto, y con un servidor que manda una imagen JPEG rota.
+                           For Each rota In {False, True}
+                               Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+                               l.Start()
+                               MiProxy_Conf.tipo = TIPOPROXY.CUSTOM
+                               MiProxy_Conf.httpproxy = "127.0.0.1"
+                               MiProxy_Conf.puerto = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+                               If rota Then
+                                   Call New Threading.Thread(Sub() ImagenRota(l)).Start()
+                               Else
+                                   l.Stop()
+                               End If
+                               Dim mensajes = UI.CierraMensajes()
+                               f.BTraer.PerformClick()
+                               Dim fin As Date = Now.AddSeconds(1)
+                               UI.Espera(Function() Now > fin)
+                               f.BStop.PerformClick()
+                               UI.Espera(Function() mensajes.Count = 1 AndAlso f.BTraer.Enabled)
+                               Assert.StartsWith(If(rota, "Error:", "Error:Error en conexión al servidor"), mensajes(0))
+                               Assert.Equal(1, f.LBMapas.Items.Count)
+                               Assert.True(f.LBMapas.Enabled)
+                               l.Stop()
+                           Next
+                       End Using
+                   End Sub)
+    End Sub
+
+    Private Shared Sub ImagenRota(ByVal l As Net.Sockets.TcpListener)
+        Using c As Net.Sockets.TcpClient = l.AcceptTcpClient(), red As Net.Sockets.NetworkStream = c.GetStream()
+            Dim lector As New StreamReader(red)
+            Do While lector.ReadLine() <> ""
+            Loop
+            Dim b As Byte() = System.Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Type: image/jpeg" & vbCrLf & "Content-Length: 4" & vbCrLf & vbCrLf & "rota")
+            red.Write(b, 0, b.Length)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Un trabajo que espera a que se le suelte y entonces termina cancelado.
+    ''' </summary>
+    Private Class Trabajo
+        Implements IMapaSig
+        Public Controlador As IController
+        Public Suelta As New Threading.ManualResetEvent(False)
+        Public SeguiaEnMarcha, Hecho As Boolean
+
+        Private Sub Initialize(ByVal c As IController) Implements IMapaSig.Initialize
+            Controlador = c
+        End Sub
+
+        Private Sub start() Implements IMapaSig.start
+            Suelta.WaitOne()
+            SeguiaEnMarcha = Controlador.Running
+            Controlador.Completed(True)
+            Hecho = True
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub Controller_ElTrabajoCanceladoNoTerminaElSiguiente()
+        UI.Ejecuta(Sub()
+                       Using f As Form1 = UI.AbreForm1()
+                           Dim c As New Controller(f)
+                           Dim viejo As New Trabajo(), nuevo As New Trabajo()
+                           c.Start(viejo)
+                           c.Cancel()
+                           c.Start(nuevo)
+                           viejo.Suelta.Set()
+                           UI.Espera(Function() viejo.Hecho)
+                           Assert.False(viejo.SeguiaEnMarcha)
+                           Assert.True(c.IsRunning)
+                           nuevo.Suelta.Set()
+                           UI.Espera(Function() nuevo.Hecho AndAlso Not c.IsRunning)
                        End Using
                    End Sub)
     End Sub
@@ -106,7 +164,8 @@ Public Class DescargaTests
         UI.Ejecuta(Sub()
                        UI.UsaServidor()
                        Dim m As New MapaSig(TIPOS.MTN_25, 423000, 4474000, 30, 1000, 1000, 4, True)
-                       Dim una As Bitmap = m.TraeMapaBasico(TIPOS.MTN_25, 423000, 4474000, 30)
+                       ' La tesela que contiene el punto: 423000 / 512 y 4474000 / 512.
+                       Dim una As Bitmap = m.TraeTile(TIPOS.MTN_25, 826, 8738, 2, 30)
                        Dim dos As Bitmap = m.TraeMapaBasico_SinLogo(TIPOS.MTN_25, 423000, 4474000, 30, 1)
                        Assert.Equal(New Size(256, 256), dos.Size)
                        Assert.Equal(una.GetPixel(100, 200), dos.GetPixel(100, 200))

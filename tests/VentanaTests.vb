@@ -54,4 +54,22 @@ Public Class VentanaTests
                    End Sub)
     End Sub
 
+    <Fact>
+    Public Sub MiBitmap_PoneCadaFilaEnSuSitio()
+        UI.Ejecuta(Sub()
+                       Dim pb As New PictureBox()
+                       Dim datos(19) As Byte
+                       For k As Integer = 0 To 19
+                           datos(k) = CByte(k * 10)
+                       Next
+                       Dim bmp As Byte() = Nothing
+                       Assert.True(New MiBitmap.fpBitmapClass.fingerprintBmp().updatePicture(10, 2, datos, pb, bmp))
+                       Assert.Equal(14 + 40 + 1024, BitConverter.ToInt32(bmp, 10))
+                       ' Las filas del BMP van de abajo arriba, con 10 bytes y 2 de relleno cada una.
+                       Dim imagen As System.Drawing.Bitmap = CType(pb.Image, System.Drawing.Bitmap)
+                       Assert.Equal({100, 0}, {imagen.GetPixel(0, 0).R, imagen.GetPixel(0, 1).R})
+                       pb.Dispose()
+                   End Sub)
+    End Sub
+
 End Class
