@@ -38,31 +38,31 @@ Partial Public Class FProxy
     End Sub
 
     ''' <summary>
-    ''' Type and address go into MiProxy_Conf before the port is checked, but nothing is saved
-    ''' unless the port passes.
+    ''' Nothing goes into MiProxy_Conf, nor is saved, unless the port passes.
     ''' </summary>
     Private Sub BOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BOK.Click
-        ' Asignamos los valores a MiProxy_conf
-        If RBSin.Checked Then MiProxy_Conf.tipo = TIPOPROXY.NOPROXY Else _
-         If RBExplorer.Checked Then MiProxy_Conf.tipo = TIPOPROXY.EXPLORER Else _
-          MiProxy_Conf.tipo = TIPOPROXY.CUSTOM
-        MiProxy_Conf.httpproxy = TBProxy.Text
+        ' The port box can only be edited with Personalizar; otherwise a box left empty or not
+        ' numeric keeps the port already configured.
+        If Not RBCustom.Checked AndAlso Not IsNumeric(TBPuerto.Text) Then TBPuerto.Text = MiProxy_Conf.puerto
         Dim num As Integer
         Try
-            ' The port is checked for every proxy type, so an empty box stops OK with the numeric
-            ' error.
             num = Convert.ChangeType(TBPuerto.Text, TypeCode.Int32)
         Catch ex As Exception
             MessageBox.Show("El puerto debe ser numérico", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             TBPuerto.Focus()
             Exit Sub
         End Try
-        If num < 0 Or num > 65536 Then
-            MessageBox.Show("El puerto debe estar entre 0 y 65.536", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        If num < 0 Or num > 65535 Then
+            MessageBox.Show("El puerto debe estar entre 0 y 65.535", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             TBPuerto.Focus()
             Exit Sub
         End If
         TBPuerto.Focus()
+        ' Asignamos los valores a MiProxy_conf
+        If RBSin.Checked Then MiProxy_Conf.tipo = TIPOPROXY.NOPROXY Else _
+         If RBExplorer.Checked Then MiProxy_Conf.tipo = TIPOPROXY.EXPLORER Else _
+          MiProxy_Conf.tipo = TIPOPROXY.CUSTOM
+        MiProxy_Conf.httpproxy = TBProxy.Text
         ' Stores the text as typed, not the converted number.
         MiProxy_Conf.puerto = TBPuerto.Text
         MiProxy_Conf.fichpuntos = TBFichero.Text

@@ -64,6 +64,7 @@ Public Class FSearch
             sr.Close()
             Me.DGDatos.DataSource = todos
         Catch ex As Exception
+            If Not sr Is Nothing Then sr.Close()
             MessageBox.Show("No puedo abrir el fichero. Configurelo en el menú de configuración", "Descarga de Mapas", MessageBoxButtons.OK, MessageBoxIcon.Information)
             ' Setting DialogResult closes the modal dialog.
             Me.DialogResult = DialogResult.Cancel
@@ -86,13 +87,19 @@ Public Class FSearch
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Me.Timer1.Stop()
         ' Quotes are doubled so the text stays inside the filter literal, e.g. a'b gives "punto
-        ' like '*a''b*'".
-        todos.DefaultView.RowFilter = ("punto like '*" + TBPunto.Text.Replace("'", "''") + "*'")
+        ' like '*a''b*'", and the LIKE wildcards *, % and brackets go inside brackets, e.g. a*b
+        ' gives "punto like '*a[*]b*'".
+        todos.DefaultView.RowFilter = ("punto like '*" + RegularExpressions.Regex.Replace(TBPunto.Text.Replace("'", "''"), "[*%\[\]]", "[$0]") + "*'")
     End Sub
 
     Private Sub BOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BOK.Click
         Dim sel As Integer
         sel = Me.DGDatos.CurrentRowIndex
+        ' With no row left by the filter there is nothing to accept, and the dialog stays open.
+        If sel < 0 Or sel >= todos.DefaultView.Count Then
+            Me.DialogResult = DialogResult.None
+            Exit Sub
+        End If
         ' Columns 2, 3 and 4 are x, y and zona in the order the table was built in Load.
         Me.x = Me.DGDatos.Item(sel, 2)   'x
         Me.y = Me.DGDatos.Item(sel, 3)   'y

@@ -273,12 +273,12 @@ Public Class Form1
     Private Sub GeneraCuadricula(ByVal h As Integer, ByVal v As Integer, ByVal origen As Integer)
 
         Dim nx, ny As Integer
-        ' The anchor is applied to the whole h x v grid, not to a single map, so for example
-        ' the centre option centres the grid.
-        CambiaOrigen(CInt(TBCx.Text), CInt(TBCy.Text), CInt(CDbl(TBDimX.Text) * h * 1000), CInt(CDbl(TBDimY.Text) * v * 1000), origen, nx, ny)
         Dim mausa As Boolean
         Dim mtipo As TIPOS
         If CheckAll(mtipo, mausa) Then
+            ' The anchor is applied to the whole h x v grid, not to a single map, so for example
+            ' the centre option centres the grid.
+            CambiaOrigen(CInt(TBCx.Text), CInt(TBCy.Text), CInt(CDbl(TBDimX.Text) * h * 1000), CInt(CDbl(TBDimY.Text) * v * 1000), origen, nx, ny)
 
             For i As Integer = 0 To h - 1
                 For j As Integer = 0 To v - 1
@@ -318,6 +318,8 @@ Public Class Form1
     End Sub
 
     Private Sub MenuDeleteList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuDeleteList.Click
+        ' Like "-", this waits while a download runs: Completed removes item 0 when a map is done.
+        If Not BQuitaMapaBatch.Enabled Then Exit Sub
         LBMapas.Items.Clear()
         LabelList.Text = "Mapas a traer: " & CStr(Me.LBMapas.Items.Count)
     End Sub
@@ -395,6 +397,8 @@ Public Class Form1
 
         e.Graphics.TextContrast = 1
         e.Graphics.DrawString(szOutputText, fontText, solidBrushText, pointText)
+        fontText.Dispose()
+        solidBrushText.Dispose()
 
     End Sub
 
@@ -407,6 +411,7 @@ Public Class Form1
             fconf.Dispose()
             fconf = Nothing
         Else
+            fconf.Dispose()
             If MiProxy_Conf.fichpuntos <> "" Then
                 BSearch.Enabled = True
             End If
@@ -580,10 +585,10 @@ Public Class Form1
             If mat.Success Then
 
                 ' CDbl uses the current culture, so the track's dot decimals are rewritten
-                ' with a comma. If a line fails to match, the previous point's values are
-                ' reused; for the first point that is 0, 0.
-                latitud = CDbl((mat.Groups("lat").Value).Replace(".", ","))
-                longitud = CDbl((mat.Groups("long").Value).Replace(".", ","))
+                ' with its decimal separator. If a line fails to match, the previous point's
+                ' values are reused; for the first point that is 0, 0.
+                latitud = CDbl((mat.Groups("lat").Value).Replace(".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator))
+                longitud = CDbl((mat.Groups("long").Value).Replace(".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator))
             End If
 
             ' Track values are in degrees, but Coord takes radians.
@@ -810,6 +815,10 @@ Public Class Form1
 
 jump:
         CBZona.SelectedIndex = CInt(coords(0).ZONA - minzona)
+        ' The cells are given by their upper-left corner, so the chosen anchor is set aside
+        ' while they are queued.
+        Dim origenElegido As Integer = origen
+        origen = 0
 
         For i As Integer = 0 To v - 1
             For j As Integer = 0 To h - 1
@@ -824,12 +833,13 @@ jump:
                     TBDimX.Text = CStr(dx / 1000 + 1)
                     TBDimY.Text = CStr(dy / 1000 + 1)
                     ' This queues through the same path as the + button, including CheckAll
-                    ' and CambiaOrigen with the current origen.
+                    ' and CambiaOrigen with origen 0.
                     BAddMapBatch_Click(Nothing, Nothing)
 
                 End If
             Next
         Next
+        origen = origenElegido
 
         Return Nothing
 

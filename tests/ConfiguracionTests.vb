@@ -24,14 +24,21 @@ Public Class ConfiguracionTests
                                                          Dim m = UI.CierraMensajes()
                                                          p.BOK.PerformClick()
                                                          mensajes.AddRange(m)
+                                                         Assert.Equal({TIPOPROXY.NOPROXY, ""}, {MiProxy_Conf.tipo, MiProxy_Conf.httpproxy})
                                                          MiProxy_Conf.LoadProfile()
                                                          Assert.Equal(TIPOPROXY.NOPROXY, MiProxy_Conf.tipo)
                                                      Next
+                                                     p.TBPuerto.Text = ""
+                                                     p.RBSin.Checked = True
+                                                     Dim sinMensaje = UI.CierraMensajes()
+                                                     p.BOK.PerformClick()
+                                                     Assert.Empty(sinMensaje)
+                                                     p.RBCustom.Checked = True
                                                      p.TBPuerto.Text = "3128"
                                                      p.BOK.PerformClick()
                                                  End Sub)
                            f.MenuProxy.PerformClick()
-                           Assert.Equal({"El puerto debe ser numérico", "El puerto debe estar entre 0 y 65.536"}, mensajes)
+                           Assert.Equal({"El puerto debe ser numérico", "El puerto debe estar entre 0 y 65.535"}, mensajes)
 
                            MiProxy_Conf.tipo = TIPOPROXY.NOPROXY
                            MiProxy_Conf.LoadProfile()
@@ -63,6 +70,10 @@ Public Class ConfiguracionTests
                                                       Dim s = CType(d, FSearch)
                                                       Dim vista As DataView = CType(s.DGDatos.DataSource, DataTable).DefaultView
                                                       Assert.Equal(10, vista.Count)
+                                                      s.TBPunto.Text = "Santiago*"
+                                                      UI.Espera(Function() vista.Count = 0)
+                                                      s.BOK.PerformClick()
+                                                      Assert.Equal(DialogResult.None, s.DialogResult)
                                                       s.TBPunto.Text = "Santiago"
                                                       UI.Espera(Function() vista.Count = 1)
                                                       s.BOK.PerformClick()

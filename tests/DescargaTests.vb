@@ -66,6 +66,8 @@ Public Class DescargaTests
                            f.Close()
                            Assert.Equal("Antes de salir debe pararse antes la descarga de mapas", mensajes.Single())
                            Assert.False(f.IsDisposed)
+                           f.MenuDeleteList.PerformClick()
+                           Assert.Equal(1, f.LBMapas.Items.Count)
 
                            f.BStop.PerformClick()
                            UI.Espera(Function() f.BTraer.Enabled)

@@ -57,6 +57,11 @@ Public Class ListaTests
         UI.Ejecuta(Sub()
                        Using f As Form1 = UI.AbreForm1()
                            f.cb22.Checked = True
+                           f.TBCx.Text = ""
+                           Dim mensajes = UI.CierraMensajes()
+                           f.MenuItem2x2.PerformClick()
+                           Assert.Equal("La coordenada X debe tener 6 dígitos", mensajes.Single())
+                           f.TBCx.Text = "423000"
                            f.MenuItem2x2.PerformClick()
                            Assert.Equal({"422000,4475000,1500,1500", "422000,4474000,1500,1500",
                                          "423000,4475000,1500,1500", "423000,4474000,1500,1500"}, Mapas(f))

@@ -21,7 +21,12 @@ Public Class TrackTests
     Public Sub LeeOziTrack_AnadeLosMapasQueCubrenElTrack_SegunSuDatum()
         UI.Ejecuta(Sub()
                        Using f As Form1 = UI.AbreForm1()
-                           Assert.True(f.LeeOziTrack(Track("WGS 84", Puntos)))
+                           ' Con punto decimal en la cultura (en-US) el track se lee igual.
+                           Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+                           Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+                           Dim leido As Boolean = f.LeeOziTrack(Track("WGS 84", Puntos))
+                           Threading.Thread.CurrentThread.CurrentCulture = cultura
+                           Assert.True(leido)
                            Assert.Equal({"30:439000,4473000,2000,2000", "30:439000,4474000,2000,2000", "30:440000,4474000,2000,2000",
                                          "30:440000,4475000,2000,2000", "30:440000,4476000,2000,2000", "30:441000,4476000,2000,2000",
                                          "30:442000,4476000,2000,2000", "30:443000,4476000,2000,2000", "30:444000,4476000,2000,2000",
@@ -58,6 +63,7 @@ Public Class TrackTests
     Public Sub CreaPath_SigueUnTramoHaciaElSureste()
         UI.Ejecuta(Sub()
                        Using f As Form1 = UI.AbreForm1()
+                           f.cb22.Checked = True
                            f.CreaPathOrAreaFromCoord(1000, 1000, {New Coord(421500, 4478300, 30, DATUM.ED50), New Coord(427500, 4472300, 30, DATUM.ED50)}, False)
                            Assert.Equal({"30:426000,4473000,2000,2000", "30:427000,4473000,2000,2000", "30:425000,4474000,2000,2000",
                                          "30:426000,4474000,2000,2000", "30:424000,4475000,2000,2000", "30:425000,4475000,2000,2000",

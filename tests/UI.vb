@@ -10,6 +10,7 @@ Imports System.Threading
 Public Module UI
     Private hilo As Control
     Private falloDialogo As Exception
+    Private respuestas As New List(Of System.Windows.Forms.Timer)
 
     Public Sub Ejecuta(ByVal accion As Action)
         If hilo Is Nothing Then
@@ -34,6 +35,8 @@ Public Module UI
                                           Catch ex As Exception
                                               fallo = ex
                                           End Try
+                                          ' Una respuesta que no llegó a usarse no pasa a la prueba siguiente.
+                                          respuestas.ForEach(Sub(r) r.Stop())
                                       End Sub))
         If falloDialogo IsNot Nothing Then fallo = falloDialogo
         falloDialogo = Nothing
@@ -46,6 +49,7 @@ Public Module UI
     Public Sub Responde(ByVal nombreTipo As String, ByVal respuesta As Action(Of Form))
         Dim t As New System.Windows.Forms.Timer()
         t.Interval = 100
+        respuestas.Add(t)
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms
                                    If f.GetType().Name = nombreTipo AndAlso f.Visible Then
