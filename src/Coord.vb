@@ -103,11 +103,10 @@ Public Class Coord
     Private Sub FromGeographicToUTM()
         Dim delta, alfa, beta1, beta2, beta3, beta4 As Double
         Dim c As Double
-        Dim e2, e21 As Double
+        Dim e21 As Double
         Dim M As Double
 
         c = (elipsoides(mdatum).a ^ 2) / elipsoides(mdatum).b
-        e2 = elipsoides(mdatum).e
         e21 = elipsoides(mdatum).ee * elipsoides(mdatum).ee
 
         'delta
@@ -178,11 +177,10 @@ Public Class Coord
         Dim beta1, beta2, beta3, beta4, beta5, beta6 As Double
         Dim M As Double
         Dim c As Double
-        Dim e2, e21 As Double
+        Dim e21 As Double
         Dim phi As Double
 
         c = (elipsoides(mdatum).a ^ 2) / elipsoides(mdatum).b
-        e2 = elipsoides(mdatum).e
         e21 = elipsoides(mdatum).ee * elipsoides(mdatum).ee
 
         Dim x, y As Double

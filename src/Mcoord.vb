@@ -20,6 +20,6 @@ Module Mcoord
     ''' at index 1.
     ''' </summary>
     Private e1 As New elipsoide(6378388, 6356911.946, 0.0819918899751156, 0.0822688896033833, "ED50")
-    Private e2 As New elipsoide(6378137, 6356752.314, 0.0818191908426203, 0.0820944379496945, "WSG84")
+    Private e2 As New elipsoide(6378137, 6356752.314, 0.0818191908426203, 0.0820944379496945, "WGS84")
     Public elipsoides() As elipsoide = {e1, e2}
 End Module
