@@ -110,7 +110,6 @@ Public Class MapaSig
 
         Dim custom_gx As Graphics
         Dim i As Integer
-        Dim j As Integer
 
         Dim iw As Integer
         Dim jw As Integer
@@ -148,7 +147,7 @@ Public Class MapaSig
         ' The canvas in pixels is the area size divided by resolucion. CType rounds to the nearest
         ' integer.
         BaseDibujo = New Bitmap(CType((dimx) / resolucion, Integer), CType((dimy) / resolucion, Integer), PixelFormat.Format24bppRgb)
-        custom_gx = Graphics.FromImage(CType(BaseDibujo, Image))
+        custom_gx = Graphics.FromImage(BaseDibujo)
         Dim cont As Integer = 0
 
         Dim posxtmp As Integer
@@ -185,10 +184,10 @@ Public Class MapaSig
                 GC.Collect()
                 baseM = TraeTile(tipo, x, y, resorigen(tipo), zona)
                 If Not baseM Is Nothing Then
-                    custom_gx.DrawImage(CType(baseM, Image), posxtmp, posytmp, CType((iw), Integer), CType((jw), Integer))
+                    custom_gx.DrawImage(baseM, posxtmp, posytmp, iw, jw)
                     cont = cont + 1
 
-                    posxtmp += CType(iw, Integer)
+                    posxtmp += iw
 
                     ' Progress is measured against the total tile count. With 3 rows by 4 columns
                     ' there are 12 tiles, so after 3 tiles it reports 25.
@@ -202,7 +201,7 @@ Public Class MapaSig
                 End If
 
             Next
-            posytmp += CType(jw, Integer)
+            posytmp += jw
 
 
         Next
@@ -292,7 +291,6 @@ Public Class MapaSig
     ''' q is the JPEG quality from 0 to 100, passed through the Quality encoder parameter.
     ''' </summary>
     Private Function SaveBitmap(ByRef bm As Bitmap, ByVal q As Integer, ByVal name As String) As Bitmap
-        Dim myEncoder As System.Drawing.Imaging.Encoder
         Dim myEncoderParameter As System.Drawing.Imaging.EncoderParameter
         Dim myEncoderParameters As System.Drawing.Imaging.EncoderParameters
         Dim myImageCodecInfo As System.Drawing.Imaging.ImageCodecInfo
@@ -335,11 +333,8 @@ Public Class MapaSig
 
         Dim myWebReq As WebRequest
         Dim myWebResp As WebResponse
-        Dim sLine As String
         Dim streamResponse As System.IO.Stream
-        Dim length As Integer
-        Dim dirURL As Uri
-        Dim contadorerrores As Object
+        Dim contadorerrores As Integer
 
         contadorerrores = 10
         TraeTile = Nothing
@@ -380,8 +375,7 @@ Public Class MapaSig
                     Continue Do
                 End If
                 streamResponse = myWebResp.GetResponseStream
-                length = CType(myWebResp.ContentLength, Integer)
-                TraeTile = New Bitmap(CType(streamResponse, System.IO.Stream))
+                TraeTile = New Bitmap(streamResponse)
                 streamResponse.Close()
                 streamResponse = Nothing
                 myWebResp.Close()
@@ -389,8 +383,6 @@ Public Class MapaSig
                 contadorerrores = 0
             Catch e As Exception
                 ' A body cut short or an image that can't be decoded counts as a failed attempt too.
-                If TryCast(e, WebException)?.Status = WebExceptionStatus.ConnectFailure Then
-                End If
                 ' An HTTP error status carries its own response, which holds a connection until closed.
                 TryCast(e, WebException)?.Response?.Close()
                 System.Threading.Thread.Sleep(20000 * (11 - contadorerrores))
@@ -428,11 +420,8 @@ Public Class MapaSig
 
         Dim myWebReq As WebRequest
         Dim myWebResp As WebResponse
-        Dim sLine As String
         Dim streamResponse As System.IO.Stream
-        Dim length As Integer
-        Dim dirURL As Uri
-        Dim contadorerrores As Object
+        Dim contadorerrores As Integer
 
         contadorerrores = 10
         TraeMapaBasico = Nothing
@@ -472,16 +461,13 @@ Public Class MapaSig
                     Continue Do
                 End If
                 streamResponse = myWebResp.GetResponseStream
-                length = CType(myWebResp.ContentLength, Integer)
-                TraeMapaBasico = New Bitmap(CType(streamResponse, System.IO.Stream))
+                TraeMapaBasico = New Bitmap(streamResponse)
                 streamResponse.Close()
                 streamResponse = Nothing
                 myWebResp.Close()
                 contadorerrores = 0
             Catch e As Exception
                 ' A body cut short or an image that can't be decoded counts as a failed attempt too.
-                If TryCast(e, WebException)?.Status = WebExceptionStatus.ConnectFailure Then
-                End If
                 ' An HTTP error status carries its own response, which holds a connection until closed.
                 TryCast(e, WebException)?.Response?.Close()
                 System.Threading.Thread.Sleep(20000 * (11 - contadorerrores))
