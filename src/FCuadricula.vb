@@ -23,7 +23,7 @@ Partial Public Class FCuadricula
                     ' The designer's CB11 becomes cell 1-1, and every other cell takes its size.
                     ' The step is width + 2, so with a 32 px box, column x=2 sits at 24 + 2*34 =
                     ' 92.
-                    arcc(x, pos1) = CType(CB11, CheckBox)
+                    arcc(x, pos1) = CB11
                 Else
                     arcc(x, pos1) = New CheckBox()
                 End If
@@ -69,7 +69,7 @@ Partial Public Class FCuadricula
     ''' <summary>
     ''' mapas changes only on OK. Cancel leaves it as the caller set it.
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbok.Click
+    Private Sub pbok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbok.Click
         Dim y, x As Integer
 
         For y = 0 To arcc.GetLength(1) - 1

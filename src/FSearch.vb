@@ -19,7 +19,7 @@ Public Class FSearch
     Private Sub FSearch_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim col As DataColumn
         Dim fila As DataRow
-        Dim pittos() As String
+        Dim campos() As String
         Dim sr As StreamReader
         Dim separador(0) As Char
         separador(0) = ControlChars.Tab
@@ -49,15 +49,15 @@ Public Class FSearch
             Do
                 linea = sr.ReadLine
                 If Not linea Is Nothing Then
-                    pittos = linea.Split(separador)
+                    campos = linea.Split(separador)
                     fila = todos.NewRow
                     ' Each line needs at least five tab-separated fields; any beyond the fifth are
                     ' ignored, and fewer raise an exception that ends in the Catch below.
-                    fila(0) = pittos(0)
-                    fila(1) = pittos(1)
-                    fila(2) = pittos(2)
-                    fila(3) = pittos(3)
-                    fila(4) = pittos(4)
+                    fila(0) = campos(0)
+                    fila(1) = campos(1)
+                    fila(2) = campos(2)
+                    fila(3) = campos(3)
+                    fila(4) = campos(4)
                     todos.Rows.Add(fila)
                 End If
             Loop Until linea Is Nothing

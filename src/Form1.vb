@@ -105,7 +105,7 @@ Public Class Form1
     ''' until the list is empty, and the Nothing sender suppresses the empty-list message at the
     ''' end of a run.
     ''' </summary>
-    Private Sub BTraer1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTraer.Click
+    Private Sub BTraer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTraer.Click
 
         BQuitaMapaBatch.Enabled = False
         BTraer.Enabled = False
@@ -149,9 +149,6 @@ Public Class Form1
         TBDimY.Text = 1
 
         MiProxy_Conf.LoadProfile()
-
-        Dim c As New Coord(0.75901589732, -0.06635520693, DATUM.WGS84)
-        Dim c2 As Coord = c.ToDatum(DATUM.ED50)
 
         ' The designer image is kept so it can be shown again after a cancelled, failed or
         ' empty run.
@@ -202,7 +199,7 @@ Public Class Form1
         End Try
     End Sub
 
-    Private Sub BQuitaMapaBatch_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BQuitaMapaBatch.Click
+    Private Sub BQuitaMapaBatch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BQuitaMapaBatch.Click
 
         ' Removing from the end keeps the indices of unvisited items valid.
         For i As Integer = LBMapas.Items.Count - 1 To 0 Step -1
@@ -355,7 +352,7 @@ Public Class Form1
             ' disabled while downloading.
             LBMapas.Items.RemoveAt(0)
             LabelList.Text = "Mapas a traer: " & CStr(Me.LBMapas.Items.Count)
-            BTraer1_Click_1(Nothing, Nothing)
+            BTraer_Click(Nothing, Nothing)
 
         End If
     End Sub
@@ -443,7 +440,7 @@ Public Class Form1
                 If (sender.Equals(Me.CBorigen(i, j))) Then
                     ' CBorigen(i, j) holds cb(i+1)(j+1). The first index is the column (cb11,
                     ' cb21, cb31 sit side by side), so i is the column and j the row.
-                    origen = CInt(3 * CInt(j) + CInt(i))
+                    origen = 3 * j + i
                 Else
                     Me.CBorigen(i, j).Checked = False
                 End If
@@ -519,8 +516,6 @@ Public Class Form1
 
 
     Public Function LeeOziTrack(ByVal nombre As String) As Boolean
-        Dim delimiters As String
-        Dim delimchars As Char()
         Dim minCx As Integer = 9999999
         Dim minCy As Integer = 9999999
         Dim maxCx, maxCy As Integer
@@ -571,9 +566,6 @@ Public Class Form1
         line = sreader.ReadLine()
         Dim numpuntos As Integer = CInt(sreader.ReadLine())
 
-        delimiters = " ,"
-        delimchars = delimiters.ToCharArray()
-        Dim words() As String = Nothing
         Dim latitud, longitud As Double
         Dim coords(numpuntos - 1) As Coord
 
